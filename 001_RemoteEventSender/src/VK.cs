@@ -1,0 +1,58 @@
+namespace RemoteEventSender
+{
+    /// <summary>
+    /// Windows' virtual-key codes for the keys that RemoteSender presses.
+    /// </summary>
+    public enum VK : ushort
+    {
+        VK_BACK = 0x08,
+        VK_CLEAR = 0x0C,
+        VK_RETURN = 0x0D,
+        VK_SHIFT = 0x10,
+        VK_CONTROL = 0x11,
+        VK_MENU = 0x12,
+        VK_LEFT = 0x25,
+        VK_UP = 0x26,
+        VK_RIGHT = 0x27,
+        VK_DOWN = 0x28,
+        VK_3 = 0x33,
+        VK_8 = 0x38,
+        VK_A = 0x41,
+        VK_B = 0x42,
+        VK_C = 0x43,
+        VK_D = 0x44,
+        VK_E = 0x45,
+        VK_F = 0x46,
+        VK_G = 0x47,
+        VK_I = 0x49,
+        VK_K = 0x4B,
+        VK_M = 0x4D,
+        VK_O = 0x4F,
+        VK_P = 0x50,
+        VK_Q = 0x51,
+        VK_R = 0x52,
+        VK_S = 0x53,
+        VK_T = 0x54,
+        VK_Y = 0x59,
+        VK_Z = 0x5A,
+        VK_LWIN = 0x5B,
+        VK_NUMPAD0 = 0x60,
+        VK_NUMPAD1 = 0x61,
+        VK_NUMPAD2 = 0x62,
+        VK_NUMPAD3 = 0x63,
+        VK_NUMPAD4 = 0x64,
+        VK_NUMPAD5 = 0x65,
+        VK_NUMPAD6 = 0x66,
+        VK_NUMPAD7 = 0x67,
+        VK_NUMPAD8 = 0x68,
+        VK_NUMPAD9 = 0x69,
+        VK_F4 = 0x73,
+        VK_F12 = 0x7B,
+        VK_BROWSER_HOME = 0xAC,
+        VK_VOLUME_MUTE = 0xAD,
+        VK_VOLUME_DOWN = 0xAE,
+        VK_VOLUME_UP = 0xAF,
+        VK_OEM_PLUS = 0xBB,
+        VK_OEM_MINUS = 0xBD
+    }
+}
