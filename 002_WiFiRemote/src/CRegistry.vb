@@ -16,7 +16,9 @@ Public Class CRegistry
         End Using
     End Function
 
+    'Only an Administrator may write HKEY_LOCAL_MACHINE; for anyone else the value stays as it was
     Public Sub SetValue(ByVal hive As String, ByVal key As String, ByVal name As String, ByVal value As Object)
+        If hive = "LM" And Not My.User.IsInRole(ApplicationServices.BuiltInRole.Administrator) Then Exit Sub
         Using regKey As RegistryKey = HiveKey(hive).CreateSubKey(key)
             regKey.SetValue(name, value)
         End Using

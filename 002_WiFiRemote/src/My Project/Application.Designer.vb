@@ -13,6 +13,9 @@ Namespace My
         <Global.System.Diagnostics.DebuggerStepThroughAttribute()> _
         Protected Overrides Sub OnCreateMainForm()
             Me.MainForm = Global.WiFiRemote.WiFiRemoteForm
+            'Mono raises Load while it maps a new window, before the form knows its own thread, so a timer
+            'started in Load would run off this thread; making the handle first keeps it on this thread.
+            Dim mainFormHandle As IntPtr = Me.MainForm.Handle
         End Sub
     End Class
 End Namespace
