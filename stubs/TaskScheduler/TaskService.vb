@@ -16,30 +16,22 @@ Namespace Microsoft.Win32.TaskScheduler
     End Enum
 
     Public Class TaskService
-        Private Shared ReadOnly Tasks As New Dictionary(Of String, TaskDefinition)
-
         Public Function NewTask() As TaskDefinition
             Return New TaskDefinition()
         End Function
 
         Public ReadOnly Property RootFolder() As TaskFolder
             Get
-                Return New TaskFolder(Tasks)
+                Return New TaskFolder()
             End Get
         End Property
     End Class
 
     Public Class TaskFolder
-        Private ReadOnly Tasks As Dictionary(Of String, TaskDefinition)
-
-        Friend Sub New(ByVal tasks As Dictionary(Of String, TaskDefinition))
-            Me.Tasks = tasks
-        End Sub
+        Private Shared ReadOnly Tasks As New Dictionary(Of String, TaskDefinition)
 
         Public Sub RegisterTaskDefinition(ByVal path As String, ByVal definition As TaskDefinition)
-            SyncLock Tasks
-                Tasks(path) = definition
-            End SyncLock
+            Tasks(path) = definition
             For Each action As ExecAction In definition.Actions
                 Console.WriteLine("Task Scheduler: registered " & path & " to run " & action.Path)
             Next
@@ -49,9 +41,7 @@ Namespace Microsoft.Win32.TaskScheduler
         End Sub
 
         Public Sub DeleteTask(ByVal path As String)
-            SyncLock Tasks
-                If Not Tasks.Remove(path) Then Throw New IO.FileNotFoundException("No task at " & path)
-            End SyncLock
+            If Not Tasks.Remove(path) Then Throw New IO.FileNotFoundException("No task at " & path)
             Console.WriteLine("Task Scheduler: deleted " & path)
         End Sub
     End Class
