@@ -115,7 +115,7 @@ namespace RemoteEventSender
                 // Out-of-range input sends nothing; the break only halts when a debugger is
                 // attached.
                 default:
-                    Debugger.Break();
+                    if (Debugger.IsAttached) Debugger.Break();
                     break;
             }
         }

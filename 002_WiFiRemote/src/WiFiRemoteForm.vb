@@ -172,7 +172,14 @@ Public Class WiFiRemoteForm
         End Try
         localEndPoint = New IPEndPoint(GetIP4Address(), portNumber)
         listener = New Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp)
-        listener.Bind(localEndPoint)
+        Try
+            listener.Bind(localEndPoint)
+        Catch ex As SocketException
+            myService.Stop()
+            listener.Close()
+            MsgBox("Port " & portNumber & " cannot be used, please correct then Start again", MsgBoxStyle.Critical, "Network Error")
+            Return
+        End Try
         listener.Listen(50)
 
         bRunning = True
@@ -197,6 +204,7 @@ Public Class WiFiRemoteForm
         Dim handler As Socket
         listener = DirectCast(ar.AsyncState, Socket)
         handler = listener.EndAccept(ar)
+        allDone.Set()
         Dim state As New StateObject()
         state.workSocket = handler
         handler.BeginReceive(state.buffer, 0, StateObject.BufferSize, 0, _
@@ -214,13 +222,17 @@ Public Class WiFiRemoteForm
         Dim content As String = String.Empty
         Dim state As StateObject = DirectCast(ar.AsyncState, StateObject)
         Dim handler As Socket = state.workSocket
-        Dim bytesRead As Integer = handler.EndReceive(ar)
+        Dim bytesRead As Integer = 0
+        Try
+            bytesRead = handler.EndReceive(ar)
+        Catch ex As SocketException 'the connection was reset: nothing more comes on it
+        End Try
         If (bytesRead > 0) Then
             state.sb.Append(Encoding.ASCII.GetString(state.buffer, 0, bytesRead))
             content = state.sb.ToString()
 
             If (content.IndexOf("<EOD>") > -1) Then
-                allDone.Set()
+                handler.Close()
                 If content.IndexOf("_tm") > -1 Then TotalMediaRemote(content) : Exit Sub
 
                 If (content.IndexOf("buttonOn") > -1) Then
@@ -291,7 +303,7 @@ Public Class WiFiRemoteForm
                                     RemoteEventSender.RemoteSender.Record()
                                 ElseIf (content.IndexOf("buttonPlay") > -1) Then
                                     RemoteEventSender.RemoteSender.Play()
-                                ElseIf (content.IndexOf("buttonStop") > -1) Then
+                                ElseIf (content.IndexOf("buttonStop") > -1) And (content.IndexOf("buttonStopServer") = -1) Then
                                     RemoteEventSender.RemoteSender.Stop()
                                 ElseIf (content.IndexOf("buttonMusic") > -1) Then
                                     RemoteEventSender.RemoteSender.Music()
@@ -329,6 +341,8 @@ Public Class WiFiRemoteForm
                 handler.BeginReceive(state.buffer, 0, StateObject.BufferSize, 0, _
                     New AsyncCallback(AddressOf ReadCallback), state)
             End If
+        Else
+            handler.Close()
         End If
 
     End Sub
@@ -601,12 +615,16 @@ Public Class WiFiRemoteForm
 
     Public Sub sendStopServer()
         Dim DummyClient As New TcpClient
-        DummyClient.Connect(IP_Address, Convert.ToInt32(AutoPortText.Text))
-        Dim ns As NetworkStream = DummyClient.GetStream()
-        If (ns.CanWrite And ns.CanRead) Then
-            Dim Msg2Server As [Byte]() = Encoding.ASCII.GetBytes("buttonStopServer" & "<EOD>")
-            ns.Write(Msg2Server, 0, Msg2Server.Length)
-        End If
+        Try
+            DummyClient.Connect(IP_Address, Convert.ToInt32(AutoPortText.Text))
+            Dim ns As NetworkStream = DummyClient.GetStream()
+            If (ns.CanWrite And ns.CanRead) Then
+                Dim Msg2Server As [Byte]() = Encoding.ASCII.GetBytes("buttonStopServer" & "<EOD>")
+                ns.Write(Msg2Server, 0, Msg2Server.Length)
+            End If
+        Catch
+            'no server is running: there is nothing to stop
+        End Try
         DummyClient.Close()
     End Sub
 

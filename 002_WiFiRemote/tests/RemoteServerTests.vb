@@ -86,6 +86,38 @@ Public Class RemoteServerTests
         StopServer()
 
         Assert.True(IsRefused(port))
+        StopServer() 'a second Stop, as closing the window after a failed start, finds no server
     End Sub
+
+    <Fact>
+    Public Sub ClientsThatCloseOrStallBeforeEodLeaveTheServerServing()
+        Using stalled As TcpClient = Connect(port)
+            Send(stalled, "buttonVo")
+            Connect(port).Close()
+
+            SendMessage(port, "buttonVolUp<EOD>")
+
+            Assert.True(WaitUntil(Function() KeyLog().Length >= 2))
+        End Using
+        Assert.Equal({"key down 0xAF", "key up 0xAF"}, KeyLog())
+    End Sub
+
+    <Fact>
+    Public Sub PortInUseIsReportedInsteadOfEndingTheProgram()
+        SendMessage(port, "buttonMute<EOD>") 'the first server holds the port
+        Assert.True(WaitUntil(Function() KeyLog().Length >= 2))
+        Dim second As New Thread(AddressOf WiFiRemoteForm.RemoteServer)
+        second.Start()
+
+        Dim report As Form = Nothing
+        Assert.True(WaitUntil(Function() TryFind(report, "Network Error")), "no message on the port in use")
+        report.Invoke(New MethodInvoker(AddressOf report.Close))
+        Assert.True(second.Join(10000), "the second RemoteServer did not return")
+    End Sub
+
+    Private Function TryFind(ByRef found As Form, ByVal title As String) As Boolean
+        found = Application.OpenForms.OfType(Of Form)().FirstOrDefault(Function(f) f.Text = title)
+        Return found IsNot Nothing
+    End Function
 
 End Class
