@@ -110,14 +110,12 @@ Public Class RemoteServerTests
         second.Start()
 
         Dim report As Form = Nothing
-        Assert.True(WaitUntil(Function() TryFind(report, "Network Error")), "no message on the port in use")
+        Assert.True(WaitUntil(Function()
+                                  report = Application.OpenForms.OfType(Of Form)().FirstOrDefault(Function(f) f.Text = "Network Error")
+                                  Return report IsNot Nothing
+                              End Function), "no message on the port in use")
         report.Invoke(New MethodInvoker(AddressOf report.Close))
         Assert.True(second.Join(10000), "the second RemoteServer did not return")
     End Sub
-
-    Private Function TryFind(ByRef found As Form, ByVal title As String) As Boolean
-        found = Application.OpenForms.OfType(Of Form)().FirstOrDefault(Function(f) f.Text = title)
-        Return found IsNot Nothing
-    End Function
 
 End Class
