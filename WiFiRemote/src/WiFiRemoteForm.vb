@@ -88,7 +88,7 @@ Public Class WiFiRemoteForm
     Public Shared remoteShutdown As Boolean = False
     Public Shared showForm As Boolean = True
     Public Shared clientLicence As String = ""
-    Public Shared CRLF As String = System.Convert.ToChar(10) & System.Convert.ToChar(13)
+    Public Shared CRLF As String = ControlChars.Lf & ControlChars.Cr
 
     Private Sub WiFiRemoteForm_Paint(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Paint
         If showForm = False Then
@@ -207,7 +207,7 @@ Public Class WiFiRemoteForm
         allDone.Set()
         Dim state As New StateObject()
         state.workSocket = handler
-        handler.BeginReceive(state.buffer, 0, StateObject.BufferSize, 0, _
+        handler.BeginReceive(state.buffer, 0, StateObject.BufferSize, SocketFlags.None, _
             New AsyncCallback(AddressOf ReadCallback), state)
     End Sub
 
@@ -338,7 +338,7 @@ Public Class WiFiRemoteForm
                     End If
                 End If
             Else
-                handler.BeginReceive(state.buffer, 0, StateObject.BufferSize, 0, _
+                handler.BeginReceive(state.buffer, 0, StateObject.BufferSize, SocketFlags.None, _
                     New AsyncCallback(AddressOf ReadCallback), state)
             End If
         Else
@@ -349,7 +349,7 @@ Public Class WiFiRemoteForm
 
     Private Shared Sub Send(ByVal handler As Socket, ByVal data As String)
         Dim byteData As Byte() = Encoding.ASCII.GetBytes(data)
-        handler.BeginSend(byteData, 0, byteData.Length, 0, _
+        handler.BeginSend(byteData, 0, byteData.Length, SocketFlags.None, _
             New AsyncCallback(AddressOf SendCallback), handler)
     End Sub
 
@@ -405,7 +405,7 @@ Public Class WiFiRemoteForm
 
         newTask.Actions.Add(New ExecAction(AppDomain.CurrentDomain.BaseDirectory & "WiFiRemote.exe", Nothing, Nothing))
 
-        td = DirectCast(newTask.Triggers.Add(New LogonTrigger()), LogonTrigger)
+        td = newTask.Triggers.Add(New LogonTrigger())
         td.Delay = TimeSpan.FromSeconds(20)
 
         newTask.Settings.DisallowStartIfOnBatteries = False
@@ -550,12 +550,12 @@ Public Class WiFiRemoteForm
     End Sub
 
     Private Sub AllowNumericKeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles AutoPortText.KeyPress
-        If e.KeyChar = Convert.ToChar(8) Then
+        If e.KeyChar = ControlChars.Back Then
             e.Handled = False
             Return
         End If
 
-        If e.KeyChar = Convert.ToChar(13) Then
+        If e.KeyChar = ControlChars.Cr Then
             AutoPortUpdate.Focus()
         End If
 
@@ -569,12 +569,12 @@ Public Class WiFiRemoteForm
     End Sub
 
     Private Sub AllowCharKeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles AutoNameText.KeyPress
-        If e.KeyChar = Convert.ToChar(8) Then
+        If e.KeyChar = ControlChars.Back Then
             e.Handled = False
             Return
         End If
 
-        If e.KeyChar = Convert.ToChar(13) Then
+        If e.KeyChar = ControlChars.Cr Then
             AutoNameUpdate.Focus()
         End If
 
