@@ -4,8 +4,6 @@ Imports System.Net.Sockets
 Imports System.Threading
 Imports Xunit
 
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
-
 Public Class RemoteServerTests
     Implements IDisposable
 

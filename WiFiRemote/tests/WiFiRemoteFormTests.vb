@@ -123,7 +123,7 @@ Public Class WiFiRemoteFormTests
     Public Sub KeyFiltersLetOnlyDigitsIntoThePortAndLowerCaseNamesIntoTheName()
         Assert.True(KeyPress(form.AutoPortText, "a"c).Handled)
         Assert.False(KeyPress(form.AutoPortText, "5"c).Handled)
-        Assert.False(KeyPress(form.AutoPortText, Convert.ToChar(8)).Handled)
+        Assert.False(KeyPress(form.AutoPortText, ControlChars.Back).Handled)
 
         Assert.True(KeyPress(form.AutoNameText, "_"c).Handled)
         Assert.False(KeyPress(form.AutoNameText, "-"c).Handled)
